@@ -55,7 +55,7 @@ Public Class AudioClass
     Public ReadOnly Property ExePath() As String
         Get
             Return System.IO.Path.GetDirectoryName( _
-                System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+                System.Reflection.Assembly.GetExecutingAssembly.Location)
         End Get
     End Property
 

@@ -485,7 +485,7 @@ Public Class CountSessionClass
                         .chkAlways.Checked = AutoMode
                         .chkAlways.Visible = ScanEvent
                         .ShowDialog()
-                        doadd = .i
+                        doadd = .AddItemConfirmed
                         itemnumber = .txtBarcode.Text
                         description = .TextBoxDescription.Text
                         If ScanEvent Then
@@ -494,8 +494,8 @@ Public Class CountSessionClass
                             If AutoMode <> .chkAlways.Checked Then
                                 AutoMode = .chkAlways.Checked
                                 RaiseEvent OptionsChanged(Me, EventArgs.Empty)
-                                If AddWhenInAuto <> .i Then
-                                    AddWhenInAuto = .i
+                                If AddWhenInAuto <> .AddItemConfirmed Then
+                                    AddWhenInAuto = .AddItemConfirmed
                                 End If
                             End If
                         End If

@@ -156,7 +156,7 @@ Public Class CustomSounds
     ''' <summary>
     ''' This is the folder the running assembly was loaded from.
     ''' </summary>
-    Private _baseDir As String = System.IO.Path.GetDirectoryName((System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase))
+    Private _baseDir As String = System.IO.Path.GetDirectoryName((System.Reflection.Assembly.GetExecutingAssembly.Location))
     Property SubDir() As String
         Get
             Return _subDir

@@ -28,7 +28,7 @@ Public Class MiniScanEmulator
     Public Sub InitScanner() Implements IMiniScan.InitScanner
     End Sub
 
-    Event NewBarcode(barcode As String) Implements IMiniScan.NewBarcode
+    Event NewBarcode(ByVal ScanData As String, ByVal Symbology As String) Implements IMiniScan.NewBarcode
     Sub ScannerDisable() Implements IMiniScan.ScannerDisable
     End Sub
 
@@ -41,7 +41,7 @@ Public Class MiniScanEmulator
 
     End Sub
 
-    Public Sub ScannerEnableSymbology() Implements IMiniScan.ScannerEnableSymbology
+    Public Sub ScannerEnableSymbology()
 
     End Sub
 End Class

@@ -170,7 +170,7 @@ Public Class MiniScanHoneywell
 
     End Sub
 
-    Public Function GetSymbologyCodes(ByVal deviceName As String, ByVal filename As String) As List(Of SymbologyCode) Implements IMiniScan.GetSymbologyCodes
+    Public Function GetSymbologyCodes(ByVal deviceName As String, ByVal filename As String) As List(Of SymbologyCode)
         symbologyCodes = New List(Of SymbologyCode)
         If System.IO.File.Exists(filename) Then
             Using sr As IO.StreamReader = New IO.StreamReader(filename)

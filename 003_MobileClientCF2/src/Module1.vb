@@ -21,7 +21,7 @@ Module Module1
     End Structure
     Declare Function GetSystemTime Lib "CoreDll.dll" (ByRef lpSystemTime As SystemTime) As Boolean
     Declare Function SetSystemTime Lib "CoreDll.dll" (ByRef lpSystemTime As SystemTime) As Boolean
-    Declare Function GetLastError Lib "CoreDll.dll" Alias "GetLastError" () As Double
+    Declare Function GetLastError Lib "CoreDll.dll" Alias "GetLastError" () As Integer
     Public Const FilterShowAll As String = "All"
     Public Const StatusNoScan As String = "NoScan"
     Public Const StatusScanned As String = "Scanned"

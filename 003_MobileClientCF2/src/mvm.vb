@@ -24,7 +24,7 @@ Public Class Mvm
             _encrypt = encrypt
             _filename = filename
         End If
-        Dim dirname As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim dirname As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         _filename = Path.Combine(dirname, filename)
 
         If Not File.Exists(_filename) Then

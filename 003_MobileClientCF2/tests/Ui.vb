@@ -1,0 +1,124 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs a test's steps on a UI thread of its own, as the program runs them (a Windows Forms
+''' synchronization context, so the stand-ins' events come back to it), in a fresh working folder
+''' holding the shipped settings. Dialogs that wait for a person are answered by a timer on that
+''' thread through OnDialog, as a user would click them.
+''' </summary>
+Public Module Ui
+    Private ReadOnly ExeDir As String = Path.GetDirectoryName(GetType(MainClass).Assembly.Location)
+    Private _answers As New List(Of Func(Of Form, Boolean))
+    ''' <summary>Every modal dialog seen, with its labels; "unanswered" where no answer took it and it was shut.</summary>
+    Public Dialogs As New List(Of String)
+
+    ''' <summary>Runs body on a new STA thread with its own message pump, in a new working folder.</summary>
+    Public Sub Run(ByVal body As Action)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                    Dim work As String = Path.Combine(Path.GetTempPath(), "mc-" & Guid.NewGuid().ToString("N"))
+                                    Directory.CreateDirectory(work)
+                                    Environment.CurrentDirectory = work
+                                    Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                                    AddHandler timer.Tick, AddressOf AnswerDialogs
+                                    timer.Start()
+                                    body()
+                                    timer.Stop()
+                                    For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        f.Dispose()
+                                    Next
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        _answers.Clear()
+        Dialogs.Clear()
+        t.Start()
+        If Not t.Join(120000) Then Throw New TimeoutException("UI test did not finish")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>The settings the program ships with, loaded afresh (a copy, so tests may change it).</summary>
+    Public Sub LoadShippedSettings()
+        options = New Mvm("MCOptions.set", False)
+        audit = New log("test.log")
+        InitSounds()
+    End Sub
+
+    ''' <summary>Each open dialog is offered to the answers in turn; the first that returns True handled it.</summary>
+    Public Sub OnDialog(ByVal answer As Func(Of Form, Boolean))
+        _answers.Add(answer)
+    End Sub
+
+    ''' <summary>Clicks the button with that text on a dialog whose text (or one of whose labels) holds caption.</summary>
+    Public Sub Click(ByVal caption As String, ByVal button As String)
+        OnDialog(Function(f) Shows(f, caption) AndAlso ClickButton(f, button))
+    End Sub
+
+    Public Function Shows(ByVal f As Form, ByVal caption As String) As Boolean
+        If f.Text.Contains(caption) Then Return True
+        For Each c As Control In AllControls(f)
+            If TypeOf c Is Label AndAlso c.Text.Contains(caption) Then Return True
+        Next
+        Return False
+    End Function
+
+    Public Function ClickButton(ByVal f As Form, ByVal text As String) As Boolean
+        For Each c As Control In AllControls(f)
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
+                CType(c, Button).PerformClick()
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Public Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim all As New List(Of Control)
+        For Each c As Control In parent.Controls
+            all.Add(c)
+            all.AddRange(AllControls(c))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>Pumps messages until done returns True.</summary>
+    Public Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 10000)
+        Dim until As DateTime = DateTime.Now.AddMilliseconds(timeoutMs)
+        Do Until done()
+            If DateTime.Now > until Then Throw New TimeoutException("condition not met")
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Private _answering As Boolean
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        If _answering Then Return
+        _answering = True
+        Try
+            For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                If Not f.Visible OrElse Not f.Modal Then Continue For
+                Dim seen As String = f.Text & ": " & String.Join(" | ", AllControls(f).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
+                Dim answered As Boolean = False
+                For Each answer In New List(Of Func(Of Form, Boolean))(_answers)
+                    If answer(f) Then
+                        answered = True
+                        Exit For
+                    End If
+                Next
+                ' A dialog that no answer expects is shut, so a test fails on what it saw instead of waiting.
+                If Not answered Then
+                    seen = "unanswered " & seen
+                    f.Close()
+                End If
+                Dialogs.Add(seen)
+            Next
+        Finally
+            _answering = False
+        End Try
+    End Sub
+End Module
