@@ -3,6 +3,7 @@ Public Class CountSessionClass
     Public WithEvents ScanManager As IMiniScan
 
     Private _dumbScannerMode As Boolean = False
+    Private WithEvents _scannerForm As ScannerForm = My.Forms.ScannerForm
 
     Private _showItemView As Boolean = True
     Private _invScanEqual As Boolean = True
@@ -25,6 +26,7 @@ Public Class CountSessionClass
     Public Event CurrentItemChanged(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Event OptionsChanged(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Event LowBattery(ByVal sender As Object, ByVal e As ExtendedEventArgs)
+    Public Event ScannerModeBarcode(ByVal barcode As String)
     Private _stripleadingZeroes As Boolean = False
     Public Property StripLeadingZeroes() As Boolean
         Get
@@ -181,6 +183,12 @@ Public Class CountSessionClass
         barcodeIsDataCollectionPrefix = False
         Dim isVinBarcode As Boolean = False
         Try
+            ' While the host's scanner form shows, each scan goes to the host and its list as read.
+            If _dumbScannerMode Then
+                RaiseEvent ScannerModeBarcode(barcode)
+                _scannerForm.AddBarcode(barcode)
+                Exit Sub
+            End If
 
             ' Only codes longer than 3 characters lose the "]C1" prefix. Under Option Compare Text
             ' this match, like every string compare in this file, ignores case.
@@ -204,6 +212,10 @@ Public Class CountSessionClass
             ReportError("Error trying to Process Scanned Item. Barcode " & barcode & ". err:" & ex.Message)
         End Try
 
+    End Sub
+    Private Sub ScannerFormVisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _scannerForm.VisibleChanged
+        ' Its Close button hides it, which ends the mode.
+        _dumbScannerMode = _scannerForm.Visible
     End Sub
     ''' <summary>
     ''' Example: "000120" gives "120". A code of only zeroes gives "".

@@ -218,11 +218,11 @@ Public Class ListView
             Else
                 If Not _dbdata Is Nothing Then
 
-                    Dim dsView As New BindingSource
                     ' The grid follows whatever filter and sort dvDetails currently holds.
-                    ' Filterby and SortBy only set db properties and then rebind.
-                    dsView.DataSource = _dbdata.dvDetails
-                    DataGrid1.DataSource = dsView
+                    ' Filterby and SortBy only set db properties and then rebind. It is bound to the
+                    ' view itself: under Mono a BindingSource drops the view's filter and names the
+                    ' list "DataRowView", so the "Detail" table style would not apply.
+                    DataGrid1.DataSource = _dbdata.dvDetails
 
                     SetGridtableStyle()
                 Else
@@ -376,8 +376,8 @@ Public Class ListView
 
                 ' Be sure not to reverse the current row to the same value - in this case it force changed the grid.
                 If intGridRow >= 0 Then
-                    ' DataGrid1 is bound to a BindingSource over dvDetails, so an index returned
-                    ' by dvDetails.Find is also the grid row index.
+                    ' DataGrid1 is bound to dvDetails, so an index returned by dvDetails.Find is
+                    ' also the grid row index.
                     DataGrid1.CurrentRowIndex = intGridRow
                     SyncGridRowToDbData = True
                 Else

@@ -71,6 +71,7 @@ Public Class MainClass
             AddHandler CommDataMgr.NetworkCommunicationChange, AddressOf NetworkCommunicationChangeHandler
             AddHandler CommDataMgr.NetworkAvailableChange, AddressOf NetworkAvailableChangeHandler
             AddHandler CommDataMgr.status, AddressOf UpdateStatus
+            AddHandler CountSession.ScannerModeBarcode, AddressOf CommDataMgr.Send
             audit.Write("CommdataMgr instantiated.")
             CommDataMgr.Dbdata = dbdata
 

@@ -1,13 +1,14 @@
 Imports System.Threading
 
 ''' <summary>
-''' Runs a test's steps on a UI thread of its own, as the program runs them (a Windows Forms
-''' synchronization context, so the stand-ins' events come back to it), in a fresh working folder
+''' Runs a test's steps on a UI thread of its own, as the program runs them (a synchronization
+''' context that hands work back to that thread, so the stand-ins' events come back to it), in a fresh working folder
 ''' holding the shipped settings. Dialogs that wait for a person are answered by a timer on that
 ''' thread through OnDialog, as a user would click them.
 ''' </summary>
 Public Module Ui
-    Private ReadOnly ExeDir As String = Path.GetDirectoryName(GetType(MainClass).Assembly.Location)
+    Private ReadOnly SettingsFile As String = Path.Combine(Path.GetDirectoryName(GetType(MainClass).Assembly.Location), "MCOptions.set")
+    Private ReadOnly ShippedSettings As Byte() = File.ReadAllBytes(SettingsFile)
     Private _answers As New List(Of Func(Of Form, Boolean))
     ''' <summary>Every modal dialog seen, with its labels; "unanswered" where no answer took it and it was shut.</summary>
     Public Dialogs As New List(Of String)
@@ -17,7 +18,8 @@ Public Module Ui
         Dim failure As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Try
-                                    SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                    WindowsFormsSynchronizationContext.AutoInstall = False
+                                    SynchronizationContext.SetSynchronizationContext(New ThreadContext())
                                     Dim work As String = Path.Combine(Path.GetTempPath(), "mc-" & Guid.NewGuid().ToString("N"))
                                     Directory.CreateDirectory(work)
                                     Environment.CurrentDirectory = work
@@ -37,11 +39,35 @@ Public Module Ui
         _answers.Clear()
         Dialogs.Clear()
         t.Start()
-        If Not t.Join(120000) Then Throw New TimeoutException("UI test did not finish")
+        Dim finished As Boolean = t.Join(120000)
+        File.WriteAllBytes(SettingsFile, ShippedSettings)
+        If Not finished Then Throw New TimeoutException("UI test did not finish")
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    ''' <summary>The settings the program ships with, loaded afresh (a copy, so tests may change it).</summary>
+    ''' <summary>
+    ''' Mono's WindowsFormsSynchronizationContext hands everything to the first thread that ever
+    ''' made one, which is gone by the second test, and each new control installs one again unless
+    ''' AutoInstall is off; this context hands its work to the thread that made it.
+    ''' </summary>
+    Private Class ThreadContext
+        Inherits SynchronizationContext
+        Private ReadOnly _control As New Control
+
+        Public Sub New()
+            _control.CreateControl()
+        End Sub
+
+        Public Overrides Sub Send(ByVal d As SendOrPostCallback, ByVal state As Object)
+            _control.Invoke(d, New Object() {state})
+        End Sub
+
+        Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)
+            _control.BeginInvoke(d, New Object() {state})
+        End Sub
+    End Class
+
+    ''' <summary>The settings the program ships with, loaded afresh; Run puts the shipped file back after each test.</summary>
     Public Sub LoadShippedSettings()
         options = New Mvm("MCOptions.set", False)
         audit = New log("test.log")
@@ -59,17 +85,23 @@ Public Module Ui
     End Sub
 
     Public Function Shows(ByVal f As Form, ByVal caption As String) As Boolean
-        If f.Text.Contains(caption) Then Return True
-        For Each c As Control In AllControls(f)
-            If TypeOf c Is Label AndAlso c.Text.Contains(caption) Then Return True
-        Next
-        Return False
+        Return DialogText(f).Contains(caption)
+    End Function
+
+    ''' <summary>A dialog's title and labels; for a message box (Mono draws its text), its message.</summary>
+    Public Function DialogText(ByVal f As Form) As String
+        Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim texts As New List(Of String) From {f.Text}
+        If message IsNot Nothing Then texts.Add(CStr(message.GetValue(f)))
+        texts.AddRange(AllControls(f).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
+        Return String.Join(" | ", texts)
     End Function
 
     Public Function ClickButton(ByVal f As Form, ByVal text As String) As Boolean
         For Each c As Control In AllControls(f)
             If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
-                CType(c, Button).PerformClick()
+                ' Posted, so a dialog the click opens is answered by a later tick.
+                f.BeginInvoke(New MethodInvoker(AddressOf CType(c, Button).PerformClick))
                 Return True
             End If
         Next
@@ -102,7 +134,7 @@ Public Module Ui
         Try
             For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                 If Not f.Visible OrElse Not f.Modal Then Continue For
-                Dim seen As String = f.Text & ": " & String.Join(" | ", AllControls(f).Where(Function(c) TypeOf c Is Label).Select(Function(c) c.Text))
+                Dim seen As String = DialogText(f)
                 Dim answered As Boolean = False
                 For Each answer In New List(Of Func(Of Form, Boolean))(_answers)
                     If answer(f) Then

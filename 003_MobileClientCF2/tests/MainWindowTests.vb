@@ -1,0 +1,87 @@
+''' <summary>
+''' The program as a user starts it: the main window, its menu entries, the options dialog and
+''' closing.
+''' </summary>
+Public Class MainWindowTests
+
+    Private Shared Function StartMainWindow() As frmStartup
+        Dim main As frmStartup = Global.MobileClientCF2.My.MyProject.Forms.frmStartup
+        main.Show()
+        Return main
+    End Function
+
+    <Fact>
+    Public Sub StartsWithShippedSettingsAndMarksSessionOpen()
+        Ui.Run(Sub()
+                   Ui.Click("Intermec", "Yes")
+                   Dim main As frmStartup = StartMainWindow()
+                   Assert.True(main.Visible)
+                   Assert.NotNull(main.MainMan.CountSession.ScanManager)
+                   Assert.Equal("", main.MainMan.dbdata.CountID)
+                   Assert.Equal("Open", File.ReadAllLines(options.ReadVar("SessionFile"))(0))
+                   Assert.True(File.Exists(options.ReadVar("Logfile")))
+                   Assert.DoesNotContain(Ui.Dialogs, Function(d) d.StartsWith("unanswered"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewCountOpensListView()
+        Ui.Run(Sub()
+                   Dim main As frmStartup = StartMainWindow()
+                   Ui.OnDialog(Function(f)
+                                   If TypeOf f IsNot NewCount Then Return False
+                                   CType(f, NewCount).txtCountID.Text = "12"
+                                   Return Ui.ClickButton(f, "OK")
+                               End Function)
+                   main.MainMan.CreateNewSession()
+                   Assert.Equal("12", main.MainMan.dbdata.CountID)
+                   Assert.True(main.MainMan.ListViewForm.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewCountRefusesBadCountID()
+        Ui.Run(Sub()
+                   Dim main As frmStartup = StartMainWindow()
+                   Ui.OnDialog(Function(f)
+                                   If TypeOf f IsNot NewCount Then Return False
+                                   If Ui.Dialogs.Count = 0 Then CType(f, NewCount).txtCountID.Text = "10000" : Return Ui.ClickButton(f, "OK")
+                                   Return Ui.ClickButton(f, "Cancel")
+                               End Function)
+                   Ui.Click("between 1 and 9999", "OK")
+                   Assert.False(main.MainMan.CreateCount())
+                   Assert.Equal("", main.MainMan.dbdata.CountID)
+                   Assert.Contains(Ui.Dialogs, Function(d) d.Contains("between 1 and 9999"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SavedOptionIsObeyedByNextScan()
+        Ui.Run(Sub()
+                   Dim main As frmStartup = StartMainWindow()
+                   main.MainMan.dbdata.CreateCount(5, "A1", False)
+                   main.MainMan.dbdata.AddNewDetail("1001", "Widget", 0)
+                   Ui.OnDialog(Function(f)
+                                   If TypeOf f IsNot EditOptions Then Return False
+                                   CType(f, EditOptions).chkInvScanAdd1.Checked = False
+                                   CType(f, EditOptions).chkEditScan.Checked = False
+                                   Return Ui.ClickButton(f, "Save")
+                               End Function)
+                   main.MainMan.EditOptionsShow()
+                   Assert.False(New Mvm("MCOptions.set", False).Readboolean("InvScanAdd1"))
+                   main.MainMan.CountSession.NewBarCodeHandler("1001", "user")
+                   Assert.Equal(0.0, main.MainMan.dbdata.CurrentCountQty)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAppSavesCountAndMarksSessionClosed()
+        Ui.Run(Sub()
+                   Dim main As frmStartup = StartMainWindow()
+                   main.MainMan.dbdata.CreateCount(7, "A1", False)
+                   main.MainMan.CloseApp()
+                   Assert.Equal("Closed", File.ReadAllLines(options.ReadVar("SessionFile"))(0))
+                   Assert.True(New SessionSummary(options.ReadVar("SavePointDir"), 7).Complete)
+               End Sub)
+    End Sub
+End Class
