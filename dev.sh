@@ -50,5 +50,19 @@ case "${1:-test}" in
     build; need_display
     cd 003_MobileClientCF2/src/bin/$cfg/net48
     MONO_IOMAP=all exec mono MobileClientCF2.exe ;;
-  *) echo "usage: $0 [build|test|start]"; exit 2 ;;
+  example-nortaria)
+    build
+    cd 001_NortaRia/example/bin/$cfg/net48
+    MONO_IOMAP=all exec mono NortaRiaExample.exe ;;
+  example-intermec)
+    build
+    cd 002_Intermec/example/bin/$cfg/net48
+    MONO_IOMAP=all exec mono IntermecExample.exe ;;
+  host)
+    build
+    exec mono stubs/HostServer/bin/$cfg/net48/HostServer.exe "${@:2}" ;;
+  netns)
+    build
+    exec stubs/netns.sh "${@:2}" ;;
+  *) echo "usage: $0 [build|test|start|example-nortaria|example-intermec|host PORT [ADDRESS]|netns [COMMAND...]]"; exit 2 ;;
 esac
