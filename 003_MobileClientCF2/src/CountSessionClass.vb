@@ -551,6 +551,8 @@ Public Class CountSessionClass
 
     Public Sub SetupBatteryMonitor()
         BatteryLvl = New Microsoft.WindowsMobile.Status.SystemState(33)
+        ' Changed tells only of later changes; until one comes the level is the one read now.
+        _batteryLevel = BatteryLvl.CurrentValue
         AddHandler BatteryLvl.Changed, AddressOf BatteryLevelChanged
     End Sub
     ''' <summary>
