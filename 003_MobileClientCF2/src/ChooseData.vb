@@ -58,9 +58,9 @@ End Sub
             LabelSessionType.Text = "Saved Inventory Sessions"
         End If
 
-        ' Matches names like detail12data.xml; the .xml test is case-insensitive under Option
+        ' Matches names like Detail12data.xml; the .xml test is case-insensitive under Option
         ' Compare Text. A missing SpDir makes GetFiles throw.
-        For Each file As String In System.IO.Directory.GetFiles(SpDir, "detail*.*")
+        For Each file As String In System.IO.Directory.GetFiles(SpDir, "Detail*.*")
             If System.IO.Path.GetExtension(file) = ".xml" Then ' look for XML files.
                 If System.IO.Path.GetFileNameWithoutExtension(file).EndsWith("data") Then
                     Dim ss As New SessionSummary(file)

@@ -25,15 +25,13 @@ Public Enum MiniScanDevices
 End Enum
 
 ''' <summary>
-''' One line of a device's symbology code file: code, description.
+''' One line of a device's symbology code file (code, description), read for deviceName.
 ''' </summary>
 Public Class SymbologyCode
-    Public DeviceName As String
     Public Code As String
     Public Description As String
 
     Public Sub New(ByVal deviceName As String, ByVal code As String, ByVal description As String)
-        Me.DeviceName = deviceName
         Me.Code = code
         Me.Description = description
     End Sub

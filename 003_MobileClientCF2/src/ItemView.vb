@@ -372,7 +372,7 @@ Partial Public Class ItemView
         Else
             If Not IsNumeric(Me.txtMinOrd.Text) Then Me.txtMinOrd.Text = "0"
             _dbdata.CurrentMin = Double.Parse(Me.txtMinOrd.Text)
-            If _dbdata.CurrentMin > _dbdata.CurrentMax Then Me.txtMax.Text = _dbdata.CurrentMax.ToString()
+            If _dbdata.CurrentMin > _dbdata.CurrentMax Then Me.txtMax.Text = _dbdata.CurrentMin.ToString()
         End If
 
     End Sub

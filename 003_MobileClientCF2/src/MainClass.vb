@@ -357,8 +357,7 @@ Public Class MainClass
         Dim frmEditOptions As EditOptions = New EditOptions
         frmEditOptions.ReadIntoFields()
         frmEditOptions.ShowDialog()
-        CountSession.UpdateOptions()
-        InitSounds()
+        UpdateOptions()
     End Sub
 
     Sub DisplaySupport()

@@ -71,26 +71,28 @@ Public Class DbTests
     End Sub
 
     <Theory>
-    <InlineData("Scanned", "ItemNumber", "55")>
-    <InlineData("NoScan", "ItemNumber", "1234 777")>
-    <InlineData("Variance", "Desc", "55 777")>
-    <InlineData("All", "Desc", "55 1234 777")>
-    <InlineData("", "ScanSeq", "1234 777 55")>
-    Public Sub FilterAndSortAsTheListViewShowsThem(ByVal filter As String, ByVal sort As String, ByVal shown As String)
+    <InlineData("Scanned", "Item Number", "55")>
+    <InlineData("Not Scanned", "Item Number", "1234 777")>
+    <InlineData("Variance", "Description", "55 777")>
+    <InlineData("All", "Description", "55 1234 777")>
+    <InlineData("All", "Scan Order", "1234 777 55")>
+    Public Sub FilterAndSortFromTheListViewMenus(ByVal filter As String, ByVal sort As String, ByVal shown As String)
         Ui.Run(Sub()
-                   Ui.LoadShippedSettings()
-                   Dim d As db = NewDb()
-                   Download(d, "MDCN", Hammer,
+                   Ui.Click("Unable to determine device type", "No")
+                   Dim main As New MainClass
+                   main.Initialize()
+                   Download(main.dbdata, "MDCN", Hammer,
                             Rec("02", 2, "777", "NAILS", "0", "2", "1", "4", "NoScan", "0000"),
                             Rec("02", 3, "55", "AXE", "3", "1", "1", "4", "Scanned", "0001"))
-                   ' As ListView's Filterby and SortBy set them.
-                   d.RecordFilter = filter
-                   d.Sort = sort
-                   Assert.Equal(shown, String.Join(" ", d.dvDetails.Cast(Of DataRowView).Select(Function(r) r("ItemNumber"))))
-                   ' ListView finds the current item on the sort column.
-                   d.TableIndex = 2
-                   Dim found As Integer = d.dvDetails.Find(d.CurrentRow(sort))
-                   Assert.Equal(If(shown.Contains("55"), "55", Nothing), If(found < 0, Nothing, d.dvDetails(found)("ItemNumber")))
+                   main.ListViewShow()
+                   Dim lv As ListView = main.ListViewForm
+                   ' As a user picks them from its menus.
+                   Assert.True(ScreenTests.Pick(lv.Menu, filter) AndAlso ScreenTests.Pick(lv.Menu, sort))
+                   Assert.Equal(shown, ScreenTests.Shown(lv))
+                   ' The grid's current row follows the current item, found on the sort column; the
+                   ' first row when the item is not shown.
+                   main.CountSession.SetCurrentItemByItem("55")
+                   Assert.Equal(If(shown.Contains("55"), "55", shown.Split(" "c)(0)), lv.DataGrid1(lv.DataGrid1.CurrentRowIndex, 0))
                End Sub)
     End Sub
 

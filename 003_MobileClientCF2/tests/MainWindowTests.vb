@@ -71,6 +71,7 @@ Public Class MainWindowTests
                    Assert.False(New Mvm("MCOptions.set", False).Readboolean("InvScanAdd1"))
                    main.MainMan.CountSession.NewBarCodeHandler("1001", "user")
                    Assert.Equal(0.0, main.MainMan.dbdata.CurrentCountQty)
+                   Assert.Null(main.MainMan.ItemViewForm)
                End Sub)
     End Sub
 

@@ -10,6 +10,7 @@ Public Module Ui
     Private ReadOnly SettingsFile As String = Path.Combine(Path.GetDirectoryName(GetType(MainClass).Assembly.Location), "MCOptions.set")
     Private ReadOnly ShippedSettings As Byte() = File.ReadAllBytes(SettingsFile)
     Private _answers As New List(Of Func(Of Form, Boolean))
+    Private _seen As New HashSet(Of Form)
     ''' <summary>Every modal dialog seen, with its labels; "unanswered" where no answer took it and it was shut.</summary>
     Public Dialogs As New List(Of String)
 
@@ -26,17 +27,23 @@ Public Module Ui
                                     Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
                                     AddHandler timer.Tick, AddressOf AnswerDialogs
                                     timer.Start()
-                                    body()
-                                    timer.Stop()
-                                    For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                                        f.Dispose()
-                                    Next
+                                    Try
+                                        body()
+                                    Finally
+                                        timer.Stop()
+                                        ' Dialogs first, while the forms that own them stand: Mono finalizing one
+                                        ' left behind lays out its disposed owner, which ends the test run.
+                                        For Each f As Form In _seen.Concat(Application.OpenForms.Cast(Of Form)()).ToList()
+                                            f.Dispose()
+                                        Next
+                                    End Try
                                 Catch ex As Exception
                                     failure = ex
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         _answers.Clear()
+        _seen.Clear()
         Dialogs.Clear()
         t.Start()
         Dim finished As Boolean = t.Join(120000)
@@ -134,6 +141,7 @@ Public Module Ui
         Try
             For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
                 If Not f.Visible OrElse Not f.Modal Then Continue For
+                _seen.Add(f)
                 Dim seen As String = DialogText(f)
                 Dim answered As Boolean = False
                 For Each answer In New List(Of Func(Of Form, Boolean))(_answers)
