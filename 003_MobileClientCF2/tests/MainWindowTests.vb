@@ -4,17 +4,10 @@
 ''' </summary>
 Public Class MainWindowTests
 
-    Private Shared Function StartMainWindow() As frmStartup
-        Dim main As frmStartup = Global.MobileClientCF2.My.MyProject.Forms.frmStartup
-        main.Show()
-        Return main
-    End Function
-
     <Fact>
     Public Sub StartsWithShippedSettingsAndMarksSessionOpen()
         Ui.Run(Sub()
-                   Ui.Click("Intermec", "Yes")
-                   Dim main As frmStartup = StartMainWindow()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    Assert.True(main.Visible)
                    Assert.NotNull(main.MainMan.CountSession.ScanManager)
                    Assert.Equal("", main.MainMan.dbdata.CountID)
@@ -27,7 +20,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub NewCountOpensListView()
         Ui.Run(Sub()
-                   Dim main As frmStartup = StartMainWindow()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    Ui.OnDialog(Function(f)
                                    If TypeOf f IsNot NewCount Then Return False
                                    CType(f, NewCount).txtCountID.Text = "12"
@@ -42,7 +35,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub NewCountRefusesBadCountID()
         Ui.Run(Sub()
-                   Dim main As frmStartup = StartMainWindow()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    Ui.OnDialog(Function(f)
                                    If TypeOf f IsNot NewCount Then Return False
                                    If Ui.Dialogs.Count = 0 Then CType(f, NewCount).txtCountID.Text = "10000" : Return Ui.ClickButton(f, "OK")
@@ -58,7 +51,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub SavedOptionIsObeyedByNextScan()
         Ui.Run(Sub()
-                   Dim main As frmStartup = StartMainWindow()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    main.MainMan.dbdata.CreateCount(5, "A1", False)
                    main.MainMan.dbdata.AddNewDetail("1001", "Widget", 0)
                    Ui.OnDialog(Function(f)
@@ -78,7 +71,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub CloseAppSavesCountAndMarksSessionClosed()
         Ui.Run(Sub()
-                   Dim main As frmStartup = StartMainWindow()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    main.MainMan.dbdata.CreateCount(7, "A1", False)
                    main.MainMan.CloseApp()
                    Assert.Equal("Closed", File.ReadAllLines(options.ReadVar("SessionFile"))(0))

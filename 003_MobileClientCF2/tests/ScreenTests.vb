@@ -8,8 +8,7 @@ Public Class ScreenTests
     ''' <summary>The program as a user starts it, with a count of the given items (none scanned).</summary>
     Private Shared Function Start(ByVal ParamArray items() As String) As frmStartup
         Ui.Click("Unable to determine device type", "No")
-        Dim main As frmStartup = Global.MobileClientCF2.My.MyProject.Forms.frmStartup
-        main.Show()
+        Dim main As frmStartup = Ui.StartMainWindow()
         main.MainMan.dbdata.CreateCount(1, "A1", False)
         For Each item As String In items
             main.MainMan.dbdata.AddNewDetail(item, "Item " & item, 0)

@@ -19,8 +19,7 @@ Public Class ToolTests
     Private Shared Sub Run(ByVal body As Action(Of frmStartup, MainClass))
         Ui.Run(Sub()
                    Ui.Click("Unable to determine device type", "No")
-                   Dim main As frmStartup = Global.MobileClientCF2.My.MyProject.Forms.frmStartup
-                   main.Show()
+                   Dim main As frmStartup = Ui.StartMainWindow()
                    body(main, main.MainMan)
                End Sub)
     End Sub

@@ -81,6 +81,13 @@ Public Module Ui
         InitSounds()
     End Sub
 
+    ''' <summary>Starts the program as a user does: the exe's own main window, shown, which loads it.</summary>
+    Public Function StartMainWindow() As frmStartup
+        Dim main As frmStartup = Global.MobileClientCF2.My.MyProject.Forms.frmStartup
+        main.Show()
+        Return main
+    End Function
+
     ''' <summary>Each open dialog is offered to the answers in turn; the first that returns True handled it.</summary>
     Public Sub OnDialog(ByVal answer As Func(Of Form, Boolean))
         _answers.Add(answer)
