@@ -3,6 +3,7 @@ namespace IntermecExample
     using System;
     using System.Collections.Generic;
     using System.IO;
+    using System.Threading;
     using Intermec.Device.Audio;
     using Intermec.Device.IO;
 
@@ -44,6 +45,9 @@ namespace IntermecExample
             {
                 using (RelayOptical relays = new RelayOptical())
                 {
+                    // The driver posts each change of the opto inputs to the RelayOptical, which
+                    // raises OptoChange.
+                    AutoResetEvent changed = new AutoResetEvent(false);
                     relays.OptoChange += delegate(object sender, OptoChangeEventArgs e)
                     {
                         Console.Write("  OptoChange: on");
@@ -53,17 +57,19 @@ namespace IntermecExample
                         for (int x = 0; x < 16; x++)
                             if (e.Changed[x]) Console.Write(" " + x);
                         Console.WriteLine();
+                        changed.Set();
                     };
 
                     Console.WriteLine("SetAllRelays(0x0005)");
                     relays.SetAllRelays(0x0005);
-                    relays.DoOptoEvent();
+                    changed.WaitOne(5000);
                     Console.WriteLine("  Opto0 " + relays.Opto0 + ", Opto1 " + relays.Opto1 + ", Opto2 " + relays.Opto2);
 
                     Console.WriteLine("Relay1 = true, Relay2 = false");
                     relays.Relay1 = true;
+                    changed.WaitOne(5000);
                     relays.Relay2 = false;
-                    relays.DoOptoEvent();
+                    changed.WaitOne(5000);
                     Console.WriteLine("  Opto0 " + relays.Opto0 + ", Opto1 " + relays.Opto1 + ", Opto2 " + relays.Opto2);
                 }
             }

@@ -1,6 +1,7 @@
 namespace Intermec.Tests
 {
     using System;
+    using System.Collections.Concurrent;
     using System.Collections.Generic;
     using System.IO;
     using Intermec.Device.IO;
@@ -56,17 +57,19 @@ namespace Intermec.Tests
             Install(RelayDriver, WinDriver);
             using (RelayOptical relays = new RelayOptical())
             {
+                // The driver posts each change of the inputs to the RelayOptical's message window.
+                BlockingCollection<OptoChangeEventArgs> posted = new BlockingCollection<OptoChangeEventArgs>();
                 OptoChangeEventArgs seen = null;
-                relays.OptoChange += (sender, e) => seen = e;
+                relays.OptoChange += (sender, e) => posted.Add(e);
                 relays.SetAllRelays(0x8001);
-                relays.DoOptoEvent();
+                Assert.True(posted.TryTake(out seen, 5000));
                 bool[] expected = new bool[16];
                 expected[0] = expected[15] = true;
                 Assert.Equal(expected, seen.State);
                 Assert.Equal(expected, seen.Changed);
 
                 relays.Relay15 = false;
-                relays.DoOptoEvent();
+                Assert.True(posted.TryTake(out seen, 5000));
                 expected[15] = false;
                 Assert.Equal(expected, seen.State);
                 expected[0] = false;

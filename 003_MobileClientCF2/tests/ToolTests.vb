@@ -233,11 +233,13 @@ Public Class ToolTests
     Public Sub MainWindowShowsTheNetworkTheDeviceHas()
         Run(Sub(w, m)
                 Assert.Equal("Network Available", w.lblNetwork.Text)
-                DeviceStatus("ConnectionsNetworkCount=0", "ConnectionsCount=0")
+                DeviceStatus("ConnectionsNetworkCount=0")
                 Assert.Equal("nonet.wav (async)", Played(Sub() Ui.WaitFor(Function() w.lblNetwork.Text = "No Network")))
-                ' On its cradle the device has the USB link, though no network adapter.
-                DeviceStatus("ConnectionsNetworkCount=0", "ConnectionsCount=1", "PowerExternal=1")
-                Ui.WaitFor(Function() w.lblNetwork.Text = "USB Network Available")
+                ' On its cradle the device has the USB link as well as its network.
+                DeviceStatus("PowerExternal=1")
+                Assert.Equal("netavail.wav (async)", Played(Sub() Ui.WaitFor(Function() w.lblNetwork.Text = "USB Network Available")))
+                DeviceStatus()
+                Ui.WaitFor(Function() w.lblNetwork.Text = "Network Available")
             End Sub)
     End Sub
 

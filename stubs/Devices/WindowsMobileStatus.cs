@@ -3,8 +3,10 @@
 // one key a line, named by the DEVICE_STATUS_FILE environment variable, or device-status.txt in the
 // working directory when that is unset. Keys are the SystemProperty names below; a missing file or
 // key reads as a device with a network connection, off its cradle, with full batteries:
-//   ConnectionsCount=1  ConnectionsNetworkCount=1  ConnectionsNetworkAdapters=Ethernet
+//   ConnectionsNetworkCount=1  ConnectionsNetworkAdapters=Ethernet
 //   PowerExternal=0  PowerBatteryLifePercent=100  PowerBatteryBackupLifePercent=100
+// ConnectionsCount, the number of connections, is ConnectionsNetworkCount plus PowerExternal (the
+// cradle's USB link) unless the file sets it, so a network going or a cradle coming changes it.
 // The file is read again every second for each watched state (one with a Changed handler), and
 // Changed is raised through the creating thread's SynchronizationContext when its value changes.
 namespace Microsoft.WindowsMobile.Status
@@ -27,7 +29,7 @@ namespace Microsoft.WindowsMobile.Status
     {
         private static readonly Dictionary<string, string> Defaults = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
         {
-            { "ConnectionsCount", "1" }, { "ConnectionsNetworkCount", "1" }, { "ConnectionsNetworkAdapters", "Ethernet" },
+            { "ConnectionsNetworkCount", "1" }, { "ConnectionsNetworkAdapters", "Ethernet" },
             { "PowerExternal", "0" }, { "PowerBatteryLifePercent", "100" }, { "PowerBatteryBackupLifePercent", "100" },
         };
 
@@ -93,7 +95,7 @@ namespace Microsoft.WindowsMobile.Status
 
         private static object Read(string path, string key)
         {
-            string value = Defaults[key];
+            string value = null;
             if (File.Exists(path))
                 foreach (string line in File.ReadAllLines(path))
                 {
@@ -101,6 +103,9 @@ namespace Microsoft.WindowsMobile.Status
                     if (eq > 0 && string.Equals(line.Substring(0, eq).Trim(), key, StringComparison.OrdinalIgnoreCase))
                         value = line.Substring(eq + 1).Trim();
                 }
+            if (value == null && key == "ConnectionsCount")
+                return Convert.ToInt32(Read(path, "ConnectionsNetworkCount")) + Convert.ToInt32(Read(path, "PowerExternal"));
+            value = value ?? Defaults[key];
             int number;
             return int.TryParse(value, out number) ? (object)number : value;
         }

@@ -6,18 +6,22 @@
  *   ITCOptoOpen      opens the driver with all relays off; the refresh time (how often the device
  *                    polls its inputs) has no use here, as the inputs are read when asked.
  *   ITCOptoClose     closes the driver.
- *   ITCSetRelays     sets the relay outputs to the mask.
+ *   ITCSetRelays     sets the relay outputs to the mask; when that changes them, and so the opto
+ *                    inputs, it posts WM_OPTO_EVENT (0x411) to the window SetWindowHandle named.
  *   ITCGetRelays     reads the relay outputs.
  *   ITCGetAllOpto    reads the opto inputs, and which of them changed since the previous read
  *                    (or since ITCOptoOpen).
- *   SetWindowHandle  names the window the device would post opto changes to; there is no message
- *                    queue to post to here, so the program reads changes through DoOptoEvent.
+ *   SetWindowHandle  names the window opto changes are posted to: the handle of the MessageWindow
+ *                    stand-in (stubs/Devices/WindowsCEForms.cs) is a function that takes the
+ *                    message number. ITCOptoClose forgets it.
  * Every call but SetWindowHandle returns ITC_SUCCESS.
  */
 #define ITC_SUCCESS 0x01910000u
+#define WM_OPTO_EVENT 0x411
 
 static unsigned short relays = 0;
 static unsigned short last_opto = 0;
+static void (*window)(int msg) = 0;
 
 unsigned int ITCOptoOpen(unsigned int iRefreshTime)
 {
@@ -29,12 +33,16 @@ unsigned int ITCOptoOpen(unsigned int iRefreshTime)
 
 unsigned int ITCOptoClose(void)
 {
+    window = 0;
     return ITC_SUCCESS;
 }
 
 unsigned int ITCSetRelays(unsigned short iBitMask)
 {
+    int changed = iBitMask != relays;
     relays = iBitMask;
+    if (changed && window)
+        window(WM_OPTO_EVENT);
     return ITC_SUCCESS;
 }
 
@@ -54,5 +62,5 @@ unsigned int ITCGetAllOpto(unsigned short *iBitMask, unsigned short *iChangedMas
 
 void SetWindowHandle(void *pthWnd)
 {
-    (void)pthWnd;
+    window = (void (*)(int))pthWnd;
 }
