@@ -83,8 +83,16 @@ Public Class db
     End Sub
 
 #Region "Host records"
+    ''' <summary>
+    ''' The header record is the count's header: the count takes its ID and location, as CreateCount
+    ''' does.
+    ''' </summary>
     Public Function AddHeader(ByVal record As String) As Boolean
-        Return StoreRecord(dtHeader, HeaderFields, record)
+        StoreRecord(dtHeader, HeaderFields, record)
+        CountID = HeaderFields(0).value
+        RetailLocation = IIf(HeaderFields(1).value = "", "None", HeaderFields(1).value)
+        RaiseEvent newCount(Me, New ExtendedEventArgs("ID:" & CountID, RetailLocation))
+        Return True
     End Function
     Public Function AddDetailRecord(ByVal record As String) As Boolean
         Return StoreRecord(dtDetails, DetailFields, record)

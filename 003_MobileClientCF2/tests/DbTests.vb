@@ -47,11 +47,15 @@ Public Class DbTests
         Ui.Run(Sub()
                    Ui.LoadShippedSettings()
                    Dim d As db = NewDb()
-                   Dim header As String = Rec("01", 1, "12", "Front", "Y")
+                   Dim shown As String = ""
+                   AddHandler d.newCount, Sub(s, e) shown = e.StringArg1 & " Loc:" & e.StringArg2
+                   ' The header record names the count and its location, over STID's 12.
+                   Dim header As String = Rec("01", 1, "42", "Front", "Y")
                    Dim nails As String = Rec("02", 2, "777", "NAILS", "0", "2", "1", "4", "Scanned", "0003", "ANN 2;BOB 1")
                    Download(d, "MDCN", header, Hammer, nails, HammerUpc)
 
                    Assert.Equal(2, d.ItemCount)
+                   Assert.Equal("ID:42 Loc:Front", shown)
                    Assert.Equal(header, d.packageHeader(d.dtHeader.Rows(0)))
                    Assert.Equal(Hammer, d.packageDetail(d.dtDetails.Rows(0)))
                    Assert.Equal(nails, d.packageDetail(d.dtDetails.Rows(1)))
@@ -62,6 +66,7 @@ Public Class DbTests
                    Dim saved As db = NewDb()
                    saved.LoadLastSession()
                    Assert.Equal(2, saved.ItemCount)
+                   Assert.Equal({"42", "Front"}, {saved.CountID, saved.RetailLocation})
 
                    ' A record for a stored key updates its row; blank fields take their defaults.
                    Download(d, "", Rec("02", 1, "1234", "HAMMER", "7"))
@@ -100,12 +105,14 @@ Public Class DbTests
     <InlineData(False, "No", "Yes", "012345678905", "1234", 1, 2)>
     <InlineData(False, "Yes", "Yes", "]C10012345678905", "1234", 5, 6)>
     <InlineData(False, "No", "No", "400000012348", "1234", 0, 0)>
+    <InlineData(False, "No", "No", "400000012348", "400000012348", 0, 0, "No")>
     <InlineData(False, "Yes", "Yes", "00099", "99", 1, 2)>
     <InlineData(True, "Yes", "Yes", "0001234", "1234", 3, 4)>
     <InlineData(True, "No", "Yes", "1234", "1234", 6, 7)>
-    Public Sub ScanSetsFirstAndRescanQuantities(ByVal receive As Boolean, ByVal equal As String, ByVal addOne As String, ByVal barcode As String, ByVal item As String, ByVal first As Double, ByVal rescan As Double)
+    Public Sub ScanSetsFirstAndRescanQuantities(ByVal receive As Boolean, ByVal equal As String, ByVal addOne As String, ByVal barcode As String, ByVal item As String, ByVal first As Double, ByVal rescan As Double, Optional ByVal convertInhouse As String = "Yes")
         Ui.Run(Sub()
                    Ui.LoadShippedSettings()
+                   options.WriteVar("ConvertInhousetoItem", convertInhouse)
                    Dim d As db = NewDb()
                    Download(d, If(receive, "MDRC", "MDCN"), Hammer, HammerUpc)
                    Dim session As CountSessionClass = NewSession(d)
