@@ -269,10 +269,11 @@ Public Class CountSessionClass
         Return barcode
     End Function
     ''' <summary>
-    ''' Lookup order is: the code as scanned, then the in-house form for 12-character codes starting
-    ''' with 4, then the zero-stripped form for codes of 11 or fewer characters. An unmatched code
-    ''' goes to AddItem in the form it has at that point, so a stripped code is added stripped, but
-    ''' a 12-character code is never added in its reformatted form.
+    ''' Lookup order is: the code as scanned, then (with ConvertInhousetoItem) the in-house form for
+    ''' 12-character codes starting with 4, then the zero-stripped form for codes of 11 or fewer
+    ''' characters. An unmatched code goes to AddItem in the form it has at that point, so a
+    ''' stripped code is added stripped, but a 12-character code is never added in its reformatted
+    ''' form.
     ''' </summary>
     Public Sub ProcessItem(ByVal barcode As String)
         Dim index As Integer = -1
@@ -282,7 +283,7 @@ Public Class CountSessionClass
                 'if not found, some items have 4 at the start of instead of UPC
                 'watch for this case
                 If barcode.Length = 12 Then
-                    If barcode.StartsWith("4") Then
+                    If _reformat4000 AndAlso barcode.StartsWith("4") Then
                         Dim reformatedbarcode As String
                         reformatedbarcode = Format4000(barcode)
                         index = GetIndexByBarCodeOrItem(reformatedbarcode)

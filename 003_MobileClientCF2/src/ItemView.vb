@@ -189,6 +189,7 @@ Partial Public Class ItemView
 
                             Case "e"c
                                 RaiseEvent EnterSKU(Me, New System.EventArgs())
+                                e.Handled = True
 
                         End Select
 

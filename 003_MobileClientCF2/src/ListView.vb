@@ -111,6 +111,7 @@ Public Class ListView
             audit.Write("Listview grid init error:" & ex.Message)
         End Try
 
+        updateControls()
     End Sub
 
     Public Sub clearGrid()
@@ -255,6 +256,8 @@ Public Class ListView
         ' MappingName must match the name of the bound table. If it doesn't, the grid ignores the
         ' style and shows every column.
         tStyle.MappingName = tablename
+        ' The list only displays the count: its cells are not edited.
+        tStyle.ReadOnly = True
 
 
         Dim columnStyle As DataGridTextBoxColumn
@@ -510,6 +513,19 @@ Public Class ListView
             ReportError("Error Keydown:" & ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Under Mono the grid's cell editor takes the keys, so the list's own keys are handed to
+    ''' DataGrid1_KeyDown here, before the editor or the grid sees them.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As Keys) As Boolean
+        Select Case keyData And Keys.KeyCode
+            Case Keys.S, Keys.E, Keys.Enter, Keys.F5
+                DataGrid1_KeyDown(DataGrid1, New KeyEventArgs(keyData))
+                Return True
+        End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     Private Sub ViewCurrentGridItem()
         Dim columnindex As Integer

@@ -251,6 +251,8 @@ Public Class MainClass
             With ItemViewForm
                 .DisplayFields()
                 .Show()
+                ' Show does not raise a form that is already visible, under the list view.
+                .BringToFront()
                 ' Lets the form paint before control returns.
                 Application.DoEvents()
             End With

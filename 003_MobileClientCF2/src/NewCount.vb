@@ -11,11 +11,11 @@ Public Class NewCount
             MsgBox("Count ID cannot be blank.  Use 1 or 999 if you are not sure.")
             Exit Sub
         End If
-        If Not IsNumeric(txtCountID.Text) Then
+        Dim value As Integer
+        If Not Integer.TryParse(txtCountID.Text, value) Then
             MsgBox("Count ID must be numeric")
             Exit Sub
         End If
-        Dim value As Integer = Integer.Parse(txtCountID.Text)
         If value < 1 Or value > 9999 Then
             MsgBox("Count ID must be between 1 and 9999.")
             Exit Sub

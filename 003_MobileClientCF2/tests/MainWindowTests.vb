@@ -32,19 +32,21 @@ Public Class MainWindowTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub NewCountRefusesBadCountID()
+    <Theory>
+    <InlineData("10000", "between 1 and 9999")>
+    <InlineData("12.5", "must be numeric")>
+    Public Sub NewCountRefusesBadCountID(ByVal typed As String, ByVal message As String)
         Ui.Run(Sub()
                    Dim main As frmStartup = Ui.StartMainWindow()
                    Ui.OnDialog(Function(f)
                                    If TypeOf f IsNot NewCount Then Return False
-                                   If Ui.Dialogs.Count = 0 Then CType(f, NewCount).txtCountID.Text = "10000" : Return Ui.ClickButton(f, "OK")
+                                   If Ui.Dialogs.Count = 0 Then CType(f, NewCount).txtCountID.Text = typed : Return Ui.ClickButton(f, "OK")
                                    Return Ui.ClickButton(f, "Cancel")
                                End Function)
-                   Ui.Click("between 1 and 9999", "OK")
+                   Ui.Click(message, "OK")
                    Assert.False(main.MainMan.CreateCount())
                    Assert.Equal("", main.MainMan.dbdata.CountID)
-                   Assert.Contains(Ui.Dialogs, Function(d) d.Contains("between 1 and 9999"))
+                   Assert.Contains(Ui.Dialogs, Function(d) d.Contains(message))
                End Sub)
     End Sub
 

@@ -37,13 +37,28 @@ Public Class ScreenTests
         Return String.Join(" ", Enumerable.Range(0, rows).Select(Function(i) lv.DataGrid1(i, 0)))
     End Function
 
-    ''' <summary>Keys as the control receives them: a char raises KeyPress, a Keys KeyDown.</summary>
-    Private Shared Sub Press(ByVal c As Control, ByVal ParamArray keys() As Object)
-        For Each k As Object In keys
-            Dim e As Object = If(TypeOf k Is Char, New KeyPressEventArgs(CChar(k)), New KeyEventArgs(CType(k, Keys)))
-            GetType(Control).GetMethod(If(TypeOf k Is Char, "OnKeyPress", "OnKeyDown"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    ''' <summary>Characters as the control receives them: each raises KeyPress.</summary>
+    Private Shared Sub Press(ByVal c As Control, ByVal ParamArray keys() As Char)
+        For Each k As Char In keys
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(k)})
         Next
     End Sub
+
+    ''' <summary>
+    ''' A typed key as the message loop hands it to the focused control: the key down, then its
+    ''' character, each through the form's key processing (PreProcessMessage) first.
+    ''' </summary>
+    Private Shared Sub Type(ByVal f As Form, ByVal key As Keys, Optional ByVal ch As Char = Nothing)
+        Dim target As Control = Ui.AllControls(f).Where(Function(c) c.Focused).DefaultIfEmpty(f).First()
+        If Not Send(target, &H100, key) AndAlso ch <> Nothing Then Send(target, &H102, AscW(ch))
+    End Sub
+
+    Private Shared Function Send(ByVal c As Control, ByVal msg As Integer, ByVal wParam As Integer) As Boolean
+        Dim m As Message = Message.Create(c.Handle, msg, New IntPtr(wParam), IntPtr.Zero)
+        If c.PreProcessMessage(m) Then Return True
+        GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Return False
+    End Function
 
     Private Shared Function Row(ByVal main As frmStartup, ByVal item As String) As DataRow
         Return main.MainMan.dbdata.dtDetails.Rows.Find(item)
@@ -97,10 +112,11 @@ Public Class ScreenTests
     End Sub
 
     <Theory>
-    <InlineData(False, "1002", "Yes")>
-    <InlineData(True, "1002", "No")>
-    <InlineData(False, "", "Yes")>
-    Public Sub ManualEntryCountsTheItemAndShowsIt(ByVal fromList As Boolean, ByVal answer As String, ByVal editScan As String)
+    <InlineData("Menu", "1002", "Yes")>
+    <InlineData("List", "1002", "No")>
+    <InlineData("Menu", "", "Yes")>
+    <InlineData("Item view", "1002", "Yes")>
+    Public Sub ManualEntryCountsTheItemAndShowsIt(ByVal from As String, ByVal answer As String, ByVal editScan As String)
         Ui.Run(Sub()
                    Ui.LoadShippedSettings()
                    options.WriteVar("EditScan", editScan)
@@ -110,11 +126,16 @@ Public Class ScreenTests
                                    Ui.AllControls(f).OfType(Of TextBox).First().Text = answer
                                    Return Ui.ClickButton(f, "OK")
                                End Function)
-                   If fromList Then
-                       OpenList(main).muiEnterSKU.PerformClick()
-                   Else
-                       main.muiEnterItem.PerformClick()
-                   End If
+                   Select Case from
+                       Case "List" : OpenList(main).muiEnterSKU.PerformClick()
+                       Case "Menu" : main.muiEnterItem.PerformClick()
+                       Case Else
+                           ' "e" typed in the item view's quantity box changes no figure.
+                           Dim shown As ItemView = ViewScanned(main)
+                           shown.txtQty.Focus()
+                           Type(shown, Keys.E, "e"c)
+                           Assert.Equal(1.0, CDbl(Row(main, "1001")("Count")))
+                   End Select
                    Assert.Contains(Ui.Dialogs, Function(d) d.Contains("Manual Entry"))
                    Assert.Equal(If(answer = "", 0.0, 1.0), CDbl(Row(main, "1002")("Count")))
                    Dim view As ItemView = main.MainMan.ItemViewForm
@@ -124,15 +145,20 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub F5CyclesTheFilter()
+    Public Sub TypedF5CyclesTheFilterAndSMarksTheRowScanned()
         Ui.Run(Sub()
                    Dim main As frmStartup = Start("1001", "1002")
                    Dim lv As ListView = OpenList(main)
+                   Assert.Equal("ID:1 Loc:A1 Scanned 0 of 2", lv.lblTitle2.Text)
                    For Each filter As String In {"Scanned", "Not Scanned", "Variance", "All"}
-                       Press(lv.DataGrid1, Keys.F5)
+                       Type(lv, Keys.F5)
                        Assert.Equal(filter, {lv.muiAll, lv.muiScanned, lv.muiNotScanned, lv.muiVariance}.Single(Function(m) m.Checked).Text)
                    Next
                    Assert.Equal("All", main.MainMan.dbdata.RecordFilter)
+                   Type(lv, Keys.Down)
+                   Type(lv, Keys.S, "s"c)
+                   Assert.Equal(1.0, CDbl(Row(main, "1002")("Count")))
+                   Assert.Equal("1001 1002", Shown(lv))
                End Sub)
     End Sub
 
