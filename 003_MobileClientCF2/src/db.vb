@@ -158,8 +158,10 @@ Public Class db
 #End Region
 
 #Region "Current item"
+    ''' <summary>A blank row while the count has no item there, so an empty count has a blank current item.</summary>
     Public ReadOnly Property CurrentRow() As DataRow
         Get
+            If TableIndex >= dtDetails.Rows.Count Then Return dtDetails.NewRow
             Return dtDetails.Rows(TableIndex)
         End Get
     End Property

@@ -147,6 +147,15 @@ Public Class ScreenTests
     <Fact>
     Public Sub TypedF5CyclesTheFilterAndSMarksTheRowScanned()
         Ui.Run(Sub()
+                   ' A new count with no items: F5 moves the filter with no message, and the item menus stay off.
+                   Dim lv As ListView = OpenList(Start())
+                   Dim dialogs As Integer = Ui.Dialogs.Count
+                   Type(lv, Keys.F5)
+                   Assert.Equal(dialogs, Ui.Dialogs.Count)
+                   Assert.Equal("Scanned by ItemNumber", lv.lblFilter.Text)
+                   Assert.False(lv.muiShowItems.Enabled)
+               End Sub)
+        Ui.Run(Sub()
                    Dim main As frmStartup = Start("1001", "1002")
                    Dim lv As ListView = OpenList(main)
                    Assert.Equal("ID:1 Loc:A1 Scanned 0 of 2", lv.lblTitle2.Text)
