@@ -103,7 +103,7 @@ namespace Intermec
 
    static bool ITC_ISWARNING(int err)
    {
-      if ((err >> ITC_SEVERITY_BITPOS) == ITC_WARNING_SEVERITY)       //	2
+      if (((uint)err >> ITC_SEVERITY_BITPOS) == ITC_WARNING_SEVERITY)       //	2
          return true;
       else
          return false;

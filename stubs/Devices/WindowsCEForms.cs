@@ -1,9 +1,10 @@
 // Stand-in for Microsoft.WindowsCE.Forms (Windows CE's forms library), with what RelayOptical uses:
 // a MessageWindow, which has a handle of its own and a WndProc that derived windows override to
-// handle the messages sent to it, and the Message it handles. There is no window system here: the
-// handle is the entry point of a delegate of the window's own, which native code (the relay driver
-// stand-in) calls with a message number to post it; the message then reaches WndProc through the
-// SynchronizationContext of the thread that made the window, or at once when that thread has none.
+// handle the messages sent to it (none once it is disposed), and the Message it handles. There is
+// no window system here: the handle is the entry point of a delegate of the window's own, which
+// native code (the relay driver stand-in) calls with a message number to post it; the message then
+// reaches WndProc through the SynchronizationContext of the thread that made the window, or at once
+// when that thread has none.
 namespace Microsoft.WindowsCE.Forms
 {
     using System;
@@ -15,11 +16,12 @@ namespace Microsoft.WindowsCE.Forms
         public int Msg;
     }
 
-    public class MessageWindow
+    public class MessageWindow : IDisposable
     {
         private readonly SynchronizationContext context = SynchronizationContext.Current;
         private readonly PostMessage post;
         private readonly IntPtr hwnd;
+        private bool disposed;
 
         public MessageWindow()
         {
@@ -39,9 +41,14 @@ namespace Microsoft.WindowsCE.Forms
         {
         }
 
+        public void Dispose()
+        {
+            disposed = true;
+        }
+
         private void Post(int msg)
         {
-            SendOrPostCallback deliver = s => { Message m = new Message { Msg = msg }; WndProc(ref m); };
+            SendOrPostCallback deliver = s => { Message m = new Message { Msg = msg }; if (!disposed) WndProc(ref m); };
             if (context == null) deliver(null); else context.Post(deliver, null);
         }
     }

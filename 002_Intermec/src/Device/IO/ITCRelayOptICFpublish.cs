@@ -162,6 +162,8 @@ namespace Intermec.Device.IO
             // never called in that case.
             if (iMissingDlls == 0)
                 ITCOptoClose();
+            if (wndProc != null)
+                wndProc.Dispose();
             base.Dispose(disposing);
         }
 
