@@ -18,7 +18,6 @@ Public Class AudioClass
 
     Private _beepvolume As Integer
     Private _good, _bad, _NetAvail, _noNet, _noItem, _Alert As String
-    Private _numberToSay As Double
     ''' <summary>
     ''' Must run before good, bad and the other cue methods; until then their fields are Nothing and
     ''' sound fails on Length. A setting of "none" or "" silences that cue.
@@ -88,16 +87,15 @@ Public Class AudioClass
 
 
     ''' <summary>
-    ''' The thread entry takes no arguments, so the value is handed over through _numberToSay.
+    ''' Each thread is handed its own number, so a second call cannot replace the first's.
     ''' </summary>
     Public Sub VoiceNumberBackground(ByVal numberToSay As Double)
-        _numberToSay = numberToSay
         Dim thread As New System.Threading.Thread(AddressOf VoiceNumberBackground)
-        thread.Start()
+        thread.Start(numberToSay)
     End Sub
 
-    Private Sub VoiceNumberBackground()
-        voiceNumber(_numberToSay)
+    Private Sub VoiceNumberBackground(ByVal numberToSay As Object)
+        voiceNumber(CDbl(numberToSay))
     End Sub
 
     ''' <summary>
@@ -112,20 +110,20 @@ Public Class AudioClass
             Dim thous As Integer = CInt(Math.Floor(intValue / 1000) * 1000)
             voiceNumber(thous / 1000)
             SayThousand()
-            voiceNumber(numberToSay - thous)
+            If numberToSay > thous Then voiceNumber(numberToSay - thous)
             Exit Sub
         ElseIf intValue > 99 Then  ' say '#,00
             Dim huns As Integer = CInt(Math.Floor(intValue / 100) * 100)
             voiceNumber(huns / 100)
             SayHundred()
-            voiceNumber(numberToSay - huns)
+            If numberToSay > huns Then voiceNumber(numberToSay - huns)
             Exit Sub
         Else
             ' integer part is 0 to 99.
             sound(intValue.ToString & ".wav", False)
-            ' Four decimal places, rounded by CInt. Example: 3.25 gives 2500, and the loop below
-            ' drops trailing zeros to leave 25.
-            Dim decimalDigits As String = CInt(numberToSay * 10000 - intValue * 10000).ToString
+            ' Four decimal places, rounded by CInt. Example: 3.25 gives 2500 and 3.05 gives 0500,
+            ' and the loop below drops trailing zeros to leave 25 and 05.
+            Dim decimalDigits As String = CInt(numberToSay * 10000 - intValue * 10000).ToString("0000")
             Dim decimalString As String = ""
 
             Dim ignoreZeros As Boolean = True
@@ -141,15 +139,16 @@ Public Class AudioClass
             Next
             ' A whole number leaves decimalString empty, so no "point" is spoken.
             If decimalString.Length > 0 Then
-                voiceEachDigit(Integer.Parse(decimalString))
+                voiceEachDigit(decimalString)
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' Says "point", then each digit through voiceNumber. Any exception ends the speech silently.
+    ''' Says "point", then each digit through voiceNumber, trailing zeros left out. Any exception
+    ''' ends the speech silently.
     ''' </summary>
-    Public Sub voiceEachDigit(ByVal decimalValue As Integer)
+    Public Sub voiceEachDigit(ByVal decimalValue As String)
         ' say digit 0-9
 
         Try
@@ -157,7 +156,7 @@ Public Class AudioClass
             Dim str As String = decimalValue.ToString
             Dim str2 As String = ""
             For i As Integer = str.Length - 1 To 0 Step -1
-                If str.Chars(i) <> "0" Then
+                If str.Chars(i) <> "0" OrElse str2.Length > 0 Then
                     str2 = str.Chars(i) & str2
                 End If
             Next

@@ -178,11 +178,12 @@ Public Class CommDataManager
                     s = myUtf8.GetString(data, 0, sent)
                     Send(s)
                 Loop
-                fs.Close()
                 Send("FTE")
 
             Catch ex As Exception
                 ReportError("Filestream send: " & ex.Message)
+            Finally
+                If fs IsNot Nothing Then fs.Close()
             End Try
         Catch ex As Exception
             ReportError("Filestream prepare to upload: " & ex.Message)

@@ -554,7 +554,6 @@ Public Class CountSessionClass
         BatteryLvl = New Microsoft.WindowsMobile.Status.SystemState(33)
         ' Changed tells only of later changes; until one comes the level is the one read now.
         _batteryLevel = BatteryLvl.CurrentValue
-        AddHandler BatteryLvl.Changed, AddressOf BatteryLevelChanged
     End Sub
     ''' <summary>
     ''' This fires on every level change, not only low levels. The new level is passed as text.

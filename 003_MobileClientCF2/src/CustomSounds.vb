@@ -79,7 +79,7 @@ Public Class CustomSounds
         Try
             If (IsNumeric(txtVolume.Text)) Then
                 ' A decimal such as "5.5" passes IsNumeric, but Convert.ToInt32 throws on it, so
-                ' the catch below returns False with no message.
+                ' the catch below gives the same message and returns False.
                 Dim vol As Integer = Convert.ToInt32(txtVolume.Text)
                 ' The range is inclusive, so 0 and 10 are both accepted.
                 If (vol >= 0 And vol <= 10) Then
@@ -91,7 +91,7 @@ Public Class CustomSounds
                 ReportMsg("Please enter a number from 0 to 10 in the volume box.")
             End If
         Catch ex As Exception
-
+            ReportMsg("Please enter a number from 0 to 10 in the volume box.")
         End Try
 
         Return ret

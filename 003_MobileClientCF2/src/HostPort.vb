@@ -76,7 +76,7 @@ Public Class HostPort
         Try
             SyncLock _sendPacket
                 _sendPacket.Payload = message
-                Dim bytes As Byte() = Encoding.ASCII.GetBytes(_sendPacket.PacketString)
+                Dim bytes As Byte() = _sendPacket.BytePacketBuffer
                 client.GetStream.Write(bytes, 0, bytes.Length)
             End SyncLock
         Catch ex As Exception

@@ -10,6 +10,7 @@ Public Class IPSelectAndConnect
 
         _port = port
         _initialHostName = hostname
+        _hostNameSelected = hostname
         _HP = hp
 
         ' Add any initialization after the InitializeComponent() call.
@@ -31,7 +32,7 @@ Public Class IPSelectAndConnect
 
     Public ReadOnly Property HostNameSelected() As String
         Get
-            Return _initialHostName
+            Return _hostNameSelected
         End Get
     End Property
 
@@ -85,7 +86,7 @@ Public Class IPSelectAndConnect
 
 
                             ' The hostname is saved only after a successful connect.
-                            If _connectionSuccessful Then options.WriteVar("Hostname", ip) Else lblConnectOK.Text = "Connect did not succeed."
+                            If _connectionSuccessful Then options.WriteVar("Hostname", ip) : _hostNameSelected = ip Else lblConnectOK.Text = "Connect did not succeed."
                         End If
 
                     End If
@@ -96,6 +97,7 @@ Public Class IPSelectAndConnect
                 MsgBox("Please enter a number.")
             End If
         Catch ex As Exception
+            ReportError("Connect error: " & ex.Message)
         End Try
         ' The flag is cleared before closing so a failed attempt can be retried, and the form
         ' stays open unless the connect succeeded.

@@ -86,7 +86,7 @@ Public Class ListView
                 lblTitle2.Text = strTitle2
                 lblSessionStatus.Text = Me.Countsession.LastScanResult
             Catch ex As Exception
-                audit.Write("Error updating title")
+                audit.Write("Error updating title: " & ex.Message)
             End Try
         End If
     End Sub
@@ -246,9 +246,11 @@ Public Class ListView
 
     Private Sub ClearGridtableStyle()
         DataGrid1.TableStyles.Clear()
-        ' This binds dtDetails directly rather than the dvDetails view used by
-        ' SetGridDataSourcetoDetailView.
-        DataGrid1.DataSource = _dbdata.dtDetails
+        ' The same dvDetails view as SetGridDataSourcetoDetailView, so the filter and sort still
+        ' apply. It is unbound first: Mono's grid keeps its styled columns when the same view is
+        ' bound again.
+        DataGrid1.DataSource = Nothing
+        DataGrid1.DataSource = _dbdata.dvDetails
     End Sub
 
     Public Function GetGridtableStyle(ByVal tablename As String) As DataGridTableStyle

@@ -166,7 +166,7 @@ Module Module1
                 End If
             Next
         Catch ex As Exception
-            myAddresses = ex.ToString
+            myAddresses = ""
         End Try
 
         Return myAddresses

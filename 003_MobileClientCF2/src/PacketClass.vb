@@ -52,7 +52,8 @@ Public Class PacketClass
             _pktLengthString = _pktLengthString.PadLeft(4, "0"c)
 
             _packetString = _pktLengthString & _pktIDChar & _pktPayload & _pktChecksumString
-            _bytePacketBuffer = System.Text.Encoding.ASCII.GetBytes(_packetString)
+            ' Latin-1 keeps each checksum character 0-255 as one byte of the same value.
+            _bytePacketBuffer = System.Text.Encoding.GetEncoding(28591).GetBytes(_packetString)
 
         End Set
     End Property
@@ -101,14 +102,14 @@ Public Class PacketClass
             Return _packetString
         End Get
         Set(ByVal Value As String)
-            BytePacketBuffer = System.Text.Encoding.UTF8.GetBytes(Value)
+            BytePacketBuffer = System.Text.Encoding.GetEncoding(28591).GetBytes(Value)
         End Set
     End Property
 
     Private Function getChecksumString(ByVal intvalue As Integer) As String
 
         ' High byte then low byte, so 1000 becomes Chr(3) & Chr(232).
-        Dim temp As String = Chr(intvalue \ 256) & Chr(intvalue Mod 256)
+        Dim temp As String = ChrW(intvalue \ 256) & ChrW(intvalue Mod 256)
         Return temp
     End Function
     Private Function CalcChecksum(ByVal stringvalue As String) As Integer

@@ -38,8 +38,7 @@ Public Class SessionSummary
         Dim hasval As Boolean = False
         If ext = ".xml" Then 'detail, header or barcode header
             Dim suffix As String = cname.ToLower().Replace("barcodes", "").Replace("detail", "").Replace("header", "").Replace("data", "").Replace("schema", "")
-            ' Convert.ToInt16 throws OverflowException for values above 32767.
-            If IsNumeric(suffix) Then SessionID = Convert.ToInt16(suffix)
+            If IsNumeric(suffix) Then SessionID = Convert.ToInt32(suffix)
         End If
 
     End Sub
@@ -103,7 +102,7 @@ Public Class SessionSummary
                 Using sr As New StreamReader(SessionFileName)
                     Dim inp As String = sr.ReadLine
                     If Not inp Is Nothing AndAlso inp.Length > 0 AndAlso IsNumeric(inp) Then
-                        id = Convert.ToInt16(inp)
+                        id = Convert.ToInt32(inp)
                     End If
                 End Using
             End If

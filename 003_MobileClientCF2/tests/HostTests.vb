@@ -102,6 +102,17 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub ChecksumCharactersAbove127AreOneByteEachWay()
+        ' "B" & "VER2.38Q" sums to &HBC21.
+        Dim sent As New PacketClass With {.UseChecksum = True}
+        sent.Payload = "VER2.38Q"
+        Assert.Equal(New Byte() {&HBC, &H21}, sent.BytePacketBuffer.Skip(13).ToArray())
+        Dim received As New PacketClass With {.UseChecksum = True}
+        received.PacketString = "BVER2.38Q" & Chr(0) & ChrW(&HBC) & ChrW(&H21)
+        Assert.Equal("VER2.38Q", received.Payload)
+    End Sub
+
+    <Fact>
     Public Sub MissingRecordsAnsweredFileTransferIncomplete()
         Ui.Run(Sub()
                    StartConnected()

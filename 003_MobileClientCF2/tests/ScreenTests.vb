@@ -173,7 +173,7 @@ Public Class ScreenTests
 
     <Theory>
     <InlineData("View", False, "1002")>
-    <InlineData("View", True, "1001")>
+    <InlineData("View", True, "1002")>
     <InlineData("Set as Scanned", False, "1002")>
     Public Sub CurrentItemMenusActOnTheGridsCurrentRow(ByVal menu As String, ByVal allFields As Boolean, ByVal item As String)
         Ui.Run(Sub()
@@ -181,11 +181,13 @@ Public Class ScreenTests
                    Dim main As frmStartup = Start("1003", "1001", "1002")
                    Dim lv As ListView = OpenList(main)
                    If allFields Then
-                       ' All fields show dtDetails itself, in its stored order.
+                       ' All fields show the same sorted view, not the stored order: Desc second.
                        For Each styles As Integer In {0, 1, 0}
                            lv.muiViewAllFields.PerformClick()
                            Assert.Equal(styles, lv.DataGrid1.TableStyles.Count)
                        Next
+                       Assert.Equal("1001 1002 1003", Shown(lv))
+                       Assert.Equal("Item 1002", lv.DataGrid1(1, 1))
                    End If
                    lv.DataGrid1.CurrentRowIndex = 1
                    Assert.True(Pick(lv.Menu, menu))

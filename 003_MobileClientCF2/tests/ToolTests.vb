@@ -93,21 +93,33 @@ Public Class ToolTests
     End Sub
 
     <Fact>
-    Public Sub HostDialogRefusesLastPartsOutside1To254()
+    Public Sub HostDialogRefusesBadLastPartsAndConnectsToTheChosenAddress()
         Run(Sub(w, m)
-                Using d As New IPSelectAndConnect(New HostPort, "", 0)
+                Dim listener As New TcpListener(IPAddress.Loopback, 0)
+                listener.Start()
+                Dim hp As New HostPort
+                Using d As New IPSelectAndConnect(hp, "", CType(listener.LocalEndpoint, IPEndPoint).Port)
                     d.Show()
                     ' Loopback, should a refusal fail: never this machine's network.
                     d.LabelAddressFirstThree.Text = "127.0.0."
                     Ui.Click("Please enter", "OK")
-                    For Each last As String In {"0", "255", "x"}
+                    Ui.Click("Connect error", "OK")
+                    For Each last As String In {"0", "255", "x", "1.5"}
                         d.TextBoxAddress4.Text = last
                         d.ButtonOK.PerformClick()
                     Next
                     Assert.Equal({"Please enter a number higher than 0", "Please enter a number below 255", "Please enter a number"},
                                  Ui.Dialogs.Select(Function(t) t.Split("|"c).Last().Trim()).Where(Function(t) t.StartsWith("Please")))
+                    Assert.Contains(Ui.Dialogs, Function(t) t.Contains("Error:Connect error"))
                     Assert.Equal({"254", "254", "1", "100"}, {d.changevalue(True, "253"), d.changevalue(True, "254"), d.changevalue(False, "1"), d.changevalue(True, "x")})
+                    d.TextBoxAddress4.Text = "1"
+                    d.ButtonOK.PerformClick()
+                    Assert.True(d.ConnectionSuccessful)
+                    Assert.Equal("127.0.0.1", d.HostNameSelected)
                 End Using
+                listener.AcceptTcpClient().Close()
+                listener.Stop()
+                hp.Disconnect()
             End Sub)
     End Sub
 
@@ -175,6 +187,16 @@ Public Class ToolTests
                 Assert.Equal(saved <> volume, Ui.Dialogs.Any(Function(d) d.Contains("from 0 to 10")))
                 Assert.Equal("good.wav (async)", Played(Sub() Soundplayer.Alert()))
             End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData(4.05, "4 point 0 5")>
+    <InlineData(3.105, "3 point 1 0 5")>
+    Public Sub SpokenQuantitySaysEachDecimalDigit(ByVal quantity As Double, ByVal said As String)
+        Ui.Run(Sub()
+                   Ui.LoadShippedSettings()
+                   Assert.Equal(said, Played(Sub() Soundplayer.voiceNumber(quantity)).Replace(".wav (sync)", ""))
+               End Sub)
     End Sub
 
     <Fact>
