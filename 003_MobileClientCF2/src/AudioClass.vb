@@ -223,18 +223,18 @@ Public Class AudioClass
     Private Sub PlayFileNameSoundToPlay( _
      ByVal StrFilename As String, ByVal background As Boolean)
         Dim nUseDefaultSoundDevice As Integer
-        Dim nSynchronous As Integer
+        Dim nAsynchronous As Integer
         Dim nSoundFile As Integer
         Dim flags As Integer
         nUseDefaultSoundDevice = 0
         ' In the PlaySound API &H1 is SND_ASYNC and &H20000 is SND_FILENAME, so background=True
         ' returns at once and False waits until the clip ends.
-        nSynchronous = &H1
+        nAsynchronous = &H1
         nSoundFile = &H20000
 
         flags = 0
         If background Then
-            flags = nSynchronous
+            flags = nAsynchronous
         End If
         flags = flags Or nSoundFile
 

@@ -39,7 +39,7 @@ End Sub
    ''' <summary>
    ''' Hiding the control box leaves Open and Cancel as the only ways to close.
    ''' </summary>
-   Private Sub ChooseSP_ID_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+   Private Sub ChooseData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MinimizeBox = False
         MaximizeBox = False
         ControlBox = False
@@ -91,7 +91,7 @@ End Sub
         End If
     End Sub
 
-    Private Sub btnLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadRecv.Click
+    Private Sub btnLoadRecv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadRecv.Click
         LoadListBox(True)
     End Sub
 

@@ -304,7 +304,7 @@ Public Class CommDataManager
     End Sub
     Public Sub SendTable(ByVal tabletype As String)
         Dim dt As DataTable
-        Dim countID As String
+        Dim recordCount As String
         Dim formattedIDX As String
         Dim idx As Integer
         Dim cnt As Integer
@@ -321,14 +321,14 @@ Public Class CommDataManager
                 Case Else
                     Throw New Exception("Datamgr:Sendtable: Unknown table type:" & tabletype)
             End Select
-            countID = dt.Rows.Count.ToString.PadLeft(5, "0"c)
+            recordCount = dt.Rows.Count.ToString.PadLeft(5, "0"c)
 
             If dt.Rows.Count > 0 Then
                 formattedIDX = Right("0000" & CInt(_dbdata.CountID).ToString.Trim, 4)
 
-                audit.Write("Sending " & countID & " records for table:" & dt.TableName & ". Count ID " & _dbdata.CountID)
+                audit.Write("Sending " & recordCount & " records for table:" & dt.TableName & ". Count ID " & _dbdata.CountID)
 
-                Send("FILESEND" & countID & _dbdata.CountID)
+                Send("FILESEND" & recordCount & _dbdata.CountID)
                 Thread.Sleep(100)
                 cnt = dt.Rows.Count
                 idx = 0

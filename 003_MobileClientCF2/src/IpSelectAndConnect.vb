@@ -72,13 +72,13 @@ Public Class IPSelectAndConnect
                             ' screen.
                             Application.DoEvents()
                             Dim dels As Boolean = False
-                            Dim dels2 As Integer = 0
+                            Dim dotCount As Integer = 0
                             Dim ch As Char
                             For Each ch In ip.ToCharArray
-                                If ch = "."c Then dels2 += 1
+                                If ch = "."c Then dotCount += 1
                             Next
 
-                            If dels2 = 3 Then
+                            If dotCount = 3 Then
                                 _connectionSuccessful = _HP.connectDirect(ip, _port)
                             Else
                                 _connectionSuccessful = _HP.connect(ip, _port)

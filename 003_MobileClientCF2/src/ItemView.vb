@@ -334,7 +334,7 @@ Partial Public Class ItemView
 
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
+    Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         nextfield()
     End Sub
 
@@ -385,7 +385,7 @@ Partial Public Class ItemView
 
 #End Region
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnterSKU.Click
+    Private Sub btnEnterSKU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnterSKU.Click
         RaiseEvent EnterSKU(Me, System.EventArgs.Empty)
 
     End Sub

@@ -593,7 +593,7 @@ Public Class ListView
 
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles muiViewAllFields.Click
+    Private Sub muiViewAllFields_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles muiViewAllFields.Click
         If DataGrid1.TableStyles.Count > 0 Then
             ClearGridtableStyle()
         Else
@@ -608,7 +608,7 @@ Public Class ListView
         End If
     End Sub
 
-    Private Sub MenuItem3_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         _countsession.CurrentItemEditOrders()
     End Sub
 

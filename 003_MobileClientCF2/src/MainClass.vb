@@ -245,8 +245,8 @@ Public Class MainClass
         ' CurrentItemChanged can arrive off the form's thread. BeginInvoke reruns this method on
         ' that thread.
         If ItemViewForm.InvokeRequired Then
-            Dim delay As New deleFormShow(AddressOf ItemViewShow)
-            ItemViewForm.BeginInvoke(delay)
+            Dim showAgain As New deleFormShow(AddressOf ItemViewShow)
+            ItemViewForm.BeginInvoke(showAgain)
         Else
             With ItemViewForm
                 .DisplayFields()
