@@ -71,7 +71,7 @@ Public Class CommDataManager
 
             Select Case cmd
                 Case Is = "RQVR"
-                    Send("VER2.38Q")
+                    Send("VER" & Version)
                 Case Is = "CSON"
                     audit.Write("Server turned Checksum off.")
                     RaiseEvent status("Server turned Checksum off.")

@@ -109,7 +109,7 @@ Public Class CountSessionClass
                 Dim intermecFile As String
                 intermecFile = options.ReadVar("IntermecFile")
                 If intermecFile.Length = 0 Then
-                    MsgBox("Cannot read intermec file name.", 0, Nothing)
+                    MsgBox("Cannot read intermec file name.", MsgBoxStyle.OkOnly, Nothing)
                 Else
                     FileExists = System.IO.File.Exists(intermecFile)
                     isIntermec = True
@@ -144,10 +144,9 @@ Public Class CountSessionClass
 
     End Sub
     Public Sub SetScannerForAmbiguous()
-        ' Style 4 shows Yes/No buttons, and 6 is the Yes result. The answer is stored under
-        ' ForceIntermecDevice, the setting Init checks first.
+        ' The answer is stored under ForceIntermecDevice, the setting Init checks first.
         If MsgBox("Unable to determine device type. Is this an Intermec CK3?.", _
-                     4, Nothing) = 6 Then
+                     MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
             ScanManager = New MiniScanIntermec()
             options.WriteVar("ForceIntermecDevice", "Yes")
             Try
@@ -367,7 +366,7 @@ Public Class CountSessionClass
     End Function
     Public Sub ShowSpecialOrders()
         Dim st As String
-        If ScanManager.DeviceType = 1 Then
+        If ScanManager.DeviceType = MiniScanDevices.MiniScan Then
             ScanManager.ScannerDisable()
         End If
         Try
@@ -386,7 +385,7 @@ Public Class CountSessionClass
             audit.Write("Show special orders error:" & ex.Message)
             MsgBox("Error: Show Special Orders:" & ex.Message)
         End Try
-        If ScanManager.DeviceType = 1 Then
+        If ScanManager.DeviceType = MiniScanDevices.MiniScan Then
             Try
                 ScanManager.ScannerEnable()
             Catch ex As Exception
@@ -473,7 +472,7 @@ Public Class CountSessionClass
         Try
             Dim doadd As Boolean = False
             'disable scanner while adding
-            If ScanManager.DeviceType = 1 Then
+            If ScanManager.DeviceType = MiniScanDevices.MiniScan Then
                 Try
                     ScanManager.ScannerDisable()
                 Catch ex As Exception
@@ -527,7 +526,7 @@ Public Class CountSessionClass
                 audit.Write("Add item error:" & ex.Message)
             End Try
             'reenable scanner
-            If ScanManager.DeviceType = 1 Then
+            If ScanManager.DeviceType = MiniScanDevices.MiniScan Then
                 Try
                     ScanManager.ScannerEnable()
                 Catch ex As Exception
@@ -551,7 +550,7 @@ Public Class CountSessionClass
     End Sub
 
     Public Sub SetupBatteryMonitor()
-        BatteryLvl = New Microsoft.WindowsMobile.Status.SystemState(33)
+        BatteryLvl = New Microsoft.WindowsMobile.Status.SystemState(Microsoft.WindowsMobile.Status.SystemProperty.PowerBatteryLifePercent)
         ' Changed tells only of later changes; until one comes the level is the one read now.
         _batteryLevel = BatteryLvl.CurrentValue
     End Sub

@@ -391,7 +391,7 @@ Partial Public Class ItemView
     End Sub
     Private Sub KeyDownHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
-        If e.KeyCode = 42 Then  '42=*
+        If e.KeyCode = Keys.Print Then  ' the * key
             RaiseEvent EnableScanner(Me, New System.EventArgs())
 
         End If

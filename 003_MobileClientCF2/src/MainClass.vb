@@ -43,7 +43,7 @@ Public Class MainClass
             dbdata = New db
             AddHandler dbdata.newCount, AddressOf NewCount
             AddHandler dbdata.progress, AddressOf UpdateProgress
-            dbdata.Init("2.38Q")
+            dbdata.Init(Version)
         Catch ex As Exception
             audit.Write("DB Data error:" + ex.Message)
             MsgBox("DB Data error." + ex.Message)

@@ -62,7 +62,7 @@ Public Class MiniScanIntermec
 
     Public ReadOnly Property DeviceType() As Integer Implements IMiniScan.DeviceType
         Get
-            Return 1
+            Return MiniScanDevices.Intermec
         End Get
     End Property
     Public Sub CancelRead() Implements IMiniScan.CancelRead
