@@ -76,14 +76,9 @@ Public Class Audio
     Public Declare Function PlaySound Lib "coredll.dll" Alias "PlaySound" (ByVal szSound As String, ByVal hMod As IntPtr, ByVal flags As Int32) As Int32
     Public Sub PlaySound(ByVal strFileName As String)
         Const SND_FILENAME As Int32 = &H20000
-        Const SND_ASYNC As Int32 = &H1
-        Dim FILELOCATION As Int32
-        Dim ASYNCFLAG As Int32
-        FILELOCATION = SND_FILENAME
-        ASYNCFLAG = SND_ASYNC
         Try
-            ' Without SND_ASYNC this call returns only after the sound finishes.
-            PlaySound(strFileName, IntPtr.Zero, FILELOCATION)
+            ' Without SND_ASYNC (&H1) this call returns only after the sound finishes.
+            PlaySound(strFileName, IntPtr.Zero, SND_FILENAME)
 
         Catch ex As Exception
 

@@ -153,7 +153,7 @@ Public Class AudioClass
 
         Try
 
-            Dim str As String = decimalValue.ToString
+            Dim str As String = decimalValue
             Dim str2 As String = ""
             For i As Integer = str.Length - 1 To 0 Step -1
                 If str.Chars(i) <> "0" OrElse str2.Length > 0 Then
@@ -222,11 +222,9 @@ Public Class AudioClass
 
     Private Sub PlayFileNameSoundToPlay( _
      ByVal StrFilename As String, ByVal background As Boolean)
-        Dim nUseDefaultSoundDevice As Integer
         Dim nAsynchronous As Integer
         Dim nSoundFile As Integer
         Dim flags As Integer
-        nUseDefaultSoundDevice = 0
         ' In the PlaySound API &H1 is SND_ASYNC and &H20000 is SND_FILENAME, so background=True
         ' returns at once and False waits until the clip ends.
         nAsynchronous = &H1

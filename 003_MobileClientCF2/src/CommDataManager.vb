@@ -10,7 +10,6 @@ Public Class CommDataManager
     Dim recordBuffer As RecordBufferClass
     Dim _recCount As Integer
     Dim _recTotal As Integer
-    Dim _ss As Integer = 0
     Dim _bufferSize As Integer = 4095
     Dim _recordDelay As Integer = 50
 
@@ -66,7 +65,7 @@ Public Class CommDataManager
                 Exit Sub
             End If
 
-            cmd = packet.Substring(0, 4).ToString.Trim
+            cmd = packet.Substring(0, 4).Trim
             data = packet.Remove(0, 4)
 
             Select Case cmd

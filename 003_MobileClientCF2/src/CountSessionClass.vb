@@ -180,7 +180,6 @@ Public Class CountSessionClass
 
         stringChanged = False
         barcodeIsDataCollectionPrefix = False
-        Dim isVinBarcode As Boolean = False
         Try
             ' While the host's scanner form shows, each scan goes to the host and its list as read.
             If _dumbScannerMode Then
@@ -253,7 +252,6 @@ Public Class CountSessionClass
         'remove leading zeroes
         If barcode.StartsWith("0") Then
             Dim leadingCt As Integer = 0
-            Dim atstring As Boolean = False
             Dim c As Char
             For Each c In barcode.ToCharArray
                 If c = "0" Then

@@ -71,7 +71,6 @@ Public Class IPSelectAndConnect
                             ' Lets the wait message paint before the connect call blocks the
                             ' screen.
                             Application.DoEvents()
-                            Dim dels As Boolean = False
                             Dim dotCount As Integer = 0
                             Dim ch As Char
                             For Each ch In ip.ToCharArray

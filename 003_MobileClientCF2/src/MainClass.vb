@@ -30,8 +30,6 @@ Public Class MainClass
 
         Dim blnReturn As Boolean = False
 
-        Dim strType As String = ""
-
         Try
             init()
         Catch ex As Exception
@@ -212,7 +210,7 @@ Public Class MainClass
             ' The form is created once and reused. Handlers are attached only at creation, so they
             ' are never added twice.
             If ListViewForm Is Nothing Then
-                ListViewForm = New ListView(_dbdata, _CountSession)
+                ListViewForm = New ListView(dbdata, CountSession)
                 AddHandler ListViewForm.enterSKU, AddressOf EnterSku
                 AddHandler ListViewForm.EnableScanner, AddressOf EnableScanner
             End If
@@ -285,7 +283,7 @@ Public Class MainClass
             frmNewCount = New NewCount
             With frmNewCount
                 .txtCountID.Text = CStr(intNewCountID)
-                .txtRetailLocation.Text = CStr(strNewCountRetailLocation)
+                .txtRetailLocation.Text = strNewCountRetailLocation
                 .ShowDialog()
 
                 If .OK Then
@@ -410,11 +408,9 @@ Public Class MainClass
     Sub CreateFakeCount(ByVal recv As Boolean)
         Try
             Dim intRows As Integer = 0
-            Dim intIterations As Integer = 1
             Try
                 ' A parse failure or a cancel leaves intRows at 0, so nothing is created.
                 intRows = Integer.Parse(InputBox("Number of items to create:", "Fake Count", intRows.ToString))
-                intIterations = 1
             Catch ex As Exception
 
             End Try

@@ -115,7 +115,7 @@ Module Module1
             setresult = SetSystemTime(mySystemTime) ' Set time
 
             If Not setresult Then
-                Dim errorcode As Double = GetLastError()
+                Dim errorcode As Integer = GetLastError()
                 audit.Write("SetDateTime errorcode:" & errorcode)
             End If
 

@@ -72,7 +72,6 @@ Public Class NetworkManager
       Dim ReturnValue As Boolean = False
 
       Dim DotCount As Integer
-      Dim Temp As String = ""
       Try
          ' A port of zero or less throws into the Catch below. Connect therefore never throws and
          ' reports every failure as False.

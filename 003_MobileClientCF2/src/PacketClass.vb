@@ -109,8 +109,7 @@ Public Class PacketClass
     Private Function getChecksumString(ByVal intvalue As Integer) As String
 
         ' High byte then low byte, so 1000 becomes Chr(3) & Chr(232).
-        Dim temp As String = ChrW(intvalue \ 256) & ChrW(intvalue Mod 256)
-        Return temp
+        Return ChrW(intvalue \ 256) & ChrW(intvalue Mod 256)
     End Function
     Private Function CalcChecksum(ByVal stringvalue As String) As Integer
         Dim sum As Integer = 0

@@ -116,7 +116,7 @@ namespace Intermec.Device.IO
 
         public RelayOptical()
         {
-            InitRelayOptical((uint)0);
+            InitRelayOptical(0);
         }
 
         private void InitRelayOptical(uint iRefreshTime)
